@@ -138,6 +138,7 @@ Public Class Form1
             MovePrevious.Enabled = True
             MoveNext.Enabled = True
             MoveLast.Enabled = True
+            DesabilitaTextBox()
 
         End If
 
@@ -169,6 +170,7 @@ Public Class Form1
             MovePrevious.Enabled = True
             MoveNext.Enabled = True
             MoveLast.Enabled = True
+            DesabilitaTextBox()
 
 
         End If
