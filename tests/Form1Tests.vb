@@ -47,8 +47,11 @@ Public Class Form1Tests
                                    Next
                                End Sub
         timer.Start()
-        CType(form.Controls(name), Button).PerformClick()
-        timer.Dispose()
+        Try
+            CType(form.Controls(name), Button).PerformClick()
+        Finally
+            timer.Dispose()
+        End Try
         Assert.Empty(pending)
     End Sub
 
@@ -149,6 +152,11 @@ Public Class Form1Tests
         Assert.Equal("2|Caderno Azul|4|10|40", Stored()(1))
         Assert.Equal("Salvar", form.Controls("ButSAVE").Text)
         Assert.True(ReadOnlyBoxes())
+        ' A changed Codigo is stored on the product that was shown.
+        Click("ButEDIT")
+        Type("Codigo", "7")
+        Click("ButSAVE", "OK")
+        Assert.Equal({"2|Caderno Azul|4|10|40", "3|Borracha|20|0.5|10", "4|Lapis|30|0.8|24", "7|Caneta|10|1.5|15"}, Stored())
     End Sub
 
     <Fact>
@@ -158,6 +166,19 @@ Public Class Form1Tests
         Assert.Equal(3, Stored().Count)
         Assert.Equal("2|Caderno|4|12.9|51.6", Shown())
         Assert.Equal({"Caderno", "Borracha", "Lapis"}, Grid())
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesOnlyShownProductEvenTheLast()
+        Using connection As New SqliteConnection("Data Source=ITEM.MDB")
+            connection.Open()
+            Call New SqliteCommand("delete from Produtos where Codigo > 1; insert into Produtos values (5, 'Caneta', 2, 1, 2)", connection).ExecuteNonQuery()
+        End Using
+        Click("ButDELETE", "Yes", "OK")
+        Assert.Equal({"5|Caneta|2|1|2"}, Stored())
+        Click("ButDELETE", "Yes", "OK")
+        Assert.Empty(Stored())
+        Assert.Empty(Grid())
     End Sub
 
     <Fact>
@@ -176,9 +197,14 @@ Public Class Form1Tests
         Assert.Equal("1|Caneta|10|1.5|15", Shown())
         Assert.Equal({"Caneta", "Caderno"}, Grid())
         Assert.Equal("Todos", form.Controls("Button1").Text)
+        Click("MoveNext")
+        Assert.Equal("2|Caderno|4|12.9|51.6", Shown())
         Click("Button1")
         Assert.Equal(4, Grid().Count)
         Assert.Equal("Procurar", form.Controls("Button1").Text)
+        Type("Txtbusca", "Zz")
+        Click("Button1")
+        Assert.Empty(Grid())
     End Sub
 
     <Fact>
@@ -194,6 +220,15 @@ Public Class Form1Tests
         Type("Quantidade", "3")
         Type("Preco", "2.50")
         Assert.Equal("7.5", Box("Total").Text)
+        ' A decimal comma where the culture uses one.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
+        Try
+            Type("Preco", "2,50")
+            Assert.Equal("7,5", Box("Total").Text)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>

@@ -28,11 +28,11 @@ Public Class Form1
 
 
         RS1 = New ADODB.Recordset
-        ' exibeTexto reads the current row, so an empty table raises an error here.
         RS1.Open("select * from Produtos order by Codigo", CN, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
 
 
-        exibeTexto()
+        ' exibeTexto reads the current row, which an empty table doesn't have.
+        If Not RS1.EOF Then exibeTexto()
 
 
     End Sub
@@ -148,9 +148,9 @@ Public Class Form1
 
 
         RS1 = New ADODB.Recordset
-        ' Codigo is spliced in as a number, so non-integer text throws here. The row found is the
-        ' one whose code is in the box now.
-        RS1.Open("select * from Produtos where codigo=" & CInt(Codigo.Text), CN, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+        ' The row found is the one whose code was shown when Editar was clicked, so a changed
+        ' code is stored on that product.
+        RS1.Open("select * from Produtos where codigo=" & CInt(Codigo.Tag), CN, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
 
             RS1.Fields("Codigo").Value = Codigo.Text
             RS1.Fields("Nome").Value = Nome.Text
@@ -186,9 +186,8 @@ Public Class Form1
 
         'Excluir o produto
         RS1 = New Recordset
-        ' Removes every row with this Nome, not only the one shown. Quotes are doubled so a '
-        ' inside a name doesn't end the SQL string.
-        RS1.Open("DELETE  from Produtos where Nome = '" & Replace(Nome.Text, "'", "''") & "'", CN, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
+        ' Removes the product shown, found by its Codigo.
+        RS1.Open("DELETE  from Produtos where Codigo = " & Val(Codigo.Text), CN, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockPessimistic)
         MsgBox("'" & Nome.Text & "'  Produto Excluido ", MsgBoxStyle.Information, "Excluido")
 
         CarregaGrid()
@@ -243,7 +242,7 @@ Public Class Form1
 
     End Sub
     Private Sub Total_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Total.KeyPress
-        Total.Text = Val(Quantidade.Text) * Val(Preco.Text)
+        Total.Text = Val(Quantidade.Text) * If(IsNumeric(Preco.Text), CDbl(Preco.Text), 0)
 
     End Sub
 
@@ -257,13 +256,19 @@ Public Class Form1
             da = New OleDbDataAdapter
             ds = New DataSet
             RS1 = New ADODB.Recordset
-            ' MoveFirst raises an error when no name matches.
-            RS1.Open("SELECT * FROM Produtos WHERE Nome LIKE '" & Replace(Txtbusca.Text, "'", "''") & "%' ", CN, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
-            RS1.MoveFirst()
-            exibeTexto()
+            Dim Busca As String = "SELECT * FROM Produtos WHERE Nome LIKE '" & Replace(Txtbusca.Text, "'", "''") & "%' "
+            RS1.Open(Busca, CN, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+            ' When no name matches there is no row to show.
+            If Not RS1.EOF Then
+                RS1.MoveFirst()
+                exibeTexto()
+            End If
 
-            ' The text boxes are filled before Fill reads RS1.
-            da.Fill(ds, RS1, "ITEM")
+            ' Fill reads its recordset through, so the grid gets its own and RS1 stays on the
+            ' first match for navigation.
+            RS = New ADODB.Recordset
+            RS.Open(Busca, CN, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockOptimistic)
+            da.Fill(ds, RS, "ITEM")
             DataGrid1.DataSource = ds.Tables(0)
             Button1.Text = "Todos"
         Else
@@ -274,19 +279,20 @@ Public Class Form1
     End Sub
 
     Private Sub Preco_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Preco.TextChanged
-        ' Val reads only the leading number and uses "." as the decimal point. For example, "3"
-        ' and "2.50" give 7.5, but "2,50" reads as 2 and gives 6. Non-numeric text counts as 0.
-        Total.Text = Val(Quantidade.Text) * Val(Preco.Text)
+        ' Preco is read with the current culture's decimal point, as it is when stored, so "3" and
+        ' "2,50" give 7,5 where the comma is the decimal point. Non-numeric text counts as 0.
+        Total.Text = Val(Quantidade.Text) * If(IsNumeric(Preco.Text), CDbl(Preco.Text), 0)
 
 
     End Sub
 
     Private Sub Quantidade_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Quantidade.TextChanged
-        Total.Text = Val(Quantidade.Text) * Val(Preco.Text)
+        Total.Text = Val(Quantidade.Text) * If(IsNumeric(Preco.Text), CDbl(Preco.Text), 0)
 
     End Sub
 
     Private Sub ButEDIT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButEDIT.Click
+        Codigo.Tag = Codigo.Text
         HabilitaTextBox()
         ButEDIT.Enabled = False
         ButADD.Enabled = False

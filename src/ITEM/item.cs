@@ -189,7 +189,8 @@ namespace Item
                 if (len > 0)
                 {
                     // バイト配列からポインタに変換
-                    Marshal.Copy(byteInfo, 0, ptr, len);
+                    // The whole zeroed array is copied, so fields past a short read are zero.
+                    Marshal.Copy(byteInfo, 0, ptr, byteInfo.Length);
 
                     // 戻り値に変換
                     buff = (T)Marshal.PtrToStructure(ptr, typeof(T));
@@ -327,6 +328,8 @@ namespace Item
 
                     this.client.ReceiveTimeout = 100;
                     this.client.SendTimeout = 100;
+                    // Bytes kept from an earlier connection are dropped.
+                    this.totallength = 0;
                     this.client.GetStream().BeginRead(buff, 0, buff.Length, new AsyncCallback(ReadCallback), this.client);
                     // The keep-alive starts only after the read chain is running and fires every
                     // 500 ms.
@@ -441,7 +444,8 @@ namespace Item
         /// <summary>
         /// Reads the comma fields "a,b,n,&lt;n bytes&gt;&lt;terminator&gt;" and returns the whole
         /// frame length, or -1 while fewer bytes have arrived. For example, "A,B,5,xxxxx\r" gives
-        /// 1+1+1+1+1+1+5+1 = 12. It throws FormatException if the third field is not a number.
+        /// 1+1+1+1+1+1+5+1 = 12. It throws FormatException if the third field is not a number, and
+        /// IndexOutOfRangeException if there are fewer than three fields.
         /// </summary>
         private int GetBinaryLength(byte[] buff, int length)
         {
@@ -463,10 +467,17 @@ namespace Item
             try
             {
                 NetworkStream ns = client.GetStream();
+                int read = ns.EndRead(ar);
+                // Zero bytes means the peer has closed the connection.
+                if (read == 0)
+                {
+                    this.Disconnect();
+                    return;
+                }
                 // The count includes the bytes kept from the previous callback (totallength),
                 // because the next BeginRead appends after them. Without adding it, a frame split
                 // across two reads would be lost.
-                int len = ns.EndRead(ar) + this.totallength;
+                int len = read + this.totallength;
 
                 while (len > 0)
                 {
@@ -477,7 +488,7 @@ namespace Item
                         StringBuilder sb = new StringBuilder();
                         // The command word is everything before the first space (byte 32). It is
                         // compared with ExportCommand to pick how the frame end is found.
-                        int spPos = Array.FindIndex(buff, c => c == 32);
+                        int spPos = Array.FindIndex(buff, 0, len, c => c == 32);
 
                         // A frame starting with the export command and carrying ACK or NAK after
                         // the space ends at the first CR (13); any other frame with that command
@@ -514,12 +525,12 @@ namespace Item
                                     //GetBinaryLength(byte[] buff, int length) = 終了文字列位置を返す
                                     try
                                     {
-                                        // The catch is kept inside the loop so a bad length field
-                                        // is reported and the buffered bytes are dropped (len = 0)
-                                        // without ending the read chain.
+                                        // The catch is kept inside the loop so a bad or missing
+                                        // length field is reported and the buffered bytes are
+                                        // dropped (len = 0) without ending the read chain.
                                         crPos = GetBinaryLength(buff, len);
                                     }
-                                    catch (System.FormatException ex)
+                                    catch (Exception ex) when (ex is FormatException || ex is IndexOutOfRangeException)
                                     {
                                         errorHandler(ex.Message, ex.StackTrace);
                                         crPos = -1;
@@ -561,9 +572,16 @@ namespace Item
                     }
                 }
 
+                // A full buffer with no complete frame in it is reported and dropped, as a bad length
+                // field is, so that the next read has room.
+                if (len == buff.Length)
+                {
+                    errorHandler("no complete frame in a full receive buffer", string.Empty);
+                    len = 0;
+                }
+
                 this.totallength = len;
-                // The next read fills only the space after the kept bytes, so a frame can never
-                // grow past the 2048-byte buffer.
+                // The next read fills only the space after the kept bytes.
                 ns.BeginRead(buff, len, buff.Length - len, new AsyncCallback(ReadCallback), client);
 
             }
@@ -594,8 +612,16 @@ namespace Item
         {
             this.udp = new UdpClient(port);
             // The socket is bound to the port before joining the multicast group, because a group
-            // can only be joined on a bound socket.
-            this.udp.JoinMulticastGroup(new IPAddress(address));///マルチキャストを登録するメソッド
+            // can only be joined on a bound socket. If joining fails, the port is released.
+            try
+            {
+                this.udp.JoinMulticastGroup(new IPAddress(address));///マルチキャストを登録するメソッド
+            }
+            catch
+            {
+                this.udp.Close();
+                throw;
+            }
 
             //BackThreadにて被呼出し待機
             this.udp.BeginReceive(new AsyncCallback(UdpReadCallback), this.udp);///非呼出待機状態の開始を行うメソッド
