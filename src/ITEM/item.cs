@@ -274,29 +274,20 @@ namespace Item
         /// The handlers start as empty lambdas, so they can be invoked without a null check even
         /// when nobody has subscribed.
         /// </summary>
-        ConnectEvent connectHandler = (IPAddress a, int p) => { };   // Event action Notify for Connected
-        ConnectEvent disconnectHandler = (IPAddress a, int p) => { };   // Event action Notify for DisConnected
-        RecvEvent recvHandler = (byte[] d, int l) => { };    // Event action Notify receive
-        ErrorEvent sendingHandler = (string d, string l) => { };  // Event action Notify sending
-        ErrorEvent errorHandler = (string m, string s) => { };   // Event action Notify error
+        private event ConnectEvent connectHandler = (IPAddress a, int p) => { };   // Event action Notify for Connected
+        private event ConnectEvent disconnectHandler = (IPAddress a, int p) => { };   // Event action Notify for DisConnected
+        private event RecvEvent recvHandler = (byte[] d, int l) => { };    // Event action Notify receive
+        private event ErrorEvent sendingHandler = (string d, string l) => { };  // Event action Notify sending
+        private event ErrorEvent errorHandler = (string m, string s) => { };   // Event action Notify error
 
         /// <summary>
         /// イベント
         /// </summary>
-        public event ConnectEvent NotifyConnect { add { notifyConnect += value; } remove { notifyConnect -= value; } }
-        public event ConnectEvent NotifyDisconnect { add { notifyDisconnect += value; } remove { notifyDisconnect -= value; } }
-        public event RecvEvent NotifyRecving { add { notifyRecving += value; } remove { notifyRecving -= value; } }   // Receiving from device
-        public event ErrorEvent NotifySending { add { notifySending += value; } remove { notifySending -= value; } }  // Device to send information
-        public event ErrorEvent NotifyError { add { notifyError += value; } remove { notifyError -= value; } }     // System error
-        /// <summary>
-        /// Each accessor retries Interlocked.CompareExchange until no other thread has replaced the
-        /// delegate in between. This way a concurrent add or remove is never lost.
-        /// </summary>
-        private event ConnectEvent notifyConnect { add { var current = this.connectHandler; ConnectEvent previous; do { previous = current; var combined = (ConnectEvent)Delegate.Combine(previous, value); current = Interlocked.CompareExchange(ref this.connectHandler, combined, previous); } while (current != previous); } remove { var current = this.connectHandler; ConnectEvent previous; do { previous = current; var combined = (ConnectEvent)Delegate.Remove(previous, value); current = Interlocked.CompareExchange(ref this.connectHandler, combined, previous); } while (current != previous); } }
-        private event ConnectEvent notifyDisconnect { add { var current = this.disconnectHandler; ConnectEvent previous; do { previous = current; var combined = (ConnectEvent)Delegate.Combine(previous, value); current = Interlocked.CompareExchange(ref this.disconnectHandler, combined, previous); } while (current != previous); } remove { var current = this.disconnectHandler; ConnectEvent previous; do { previous = current; var combined = (ConnectEvent)Delegate.Remove(previous, value); current = Interlocked.CompareExchange(ref this.disconnectHandler, combined, previous); } while (current != previous); } }
-        private event RecvEvent notifyRecving { add { var current = this.recvHandler; RecvEvent previous; do { previous = current; var combined = (RecvEvent)Delegate.Combine(previous, value); current = Interlocked.CompareExchange(ref this.recvHandler, combined, previous); } while (current != previous); } remove { var current = this.recvHandler; RecvEvent previous; do { previous = current; var combined = (RecvEvent)Delegate.Remove(previous, value); current = Interlocked.CompareExchange(ref this.recvHandler, combined, previous); } while (current != previous); } }
-        private event ErrorEvent notifySending { add { var current = this.sendingHandler; ErrorEvent previous; do { previous = current; var combined = (ErrorEvent)Delegate.Combine(previous, value); current = Interlocked.CompareExchange(ref this.sendingHandler, combined, previous); } while (current != previous); } remove { var current = this.sendingHandler; ErrorEvent previous; do { previous = current; var combined = (ErrorEvent)Delegate.Remove(previous, value); current = Interlocked.CompareExchange(ref this.sendingHandler, combined, previous); } while (current != previous); } }
-        private event ErrorEvent notifyError { add { var current = this.errorHandler; ErrorEvent previous; do { previous = current; var combined = (ErrorEvent)Delegate.Combine(previous, value); current = Interlocked.CompareExchange(ref this.errorHandler, combined, previous); } while (current != previous); } remove { var current = this.errorHandler; ErrorEvent previous; do { previous = current; var combined = (ErrorEvent)Delegate.Remove(previous, value); current = Interlocked.CompareExchange(ref this.errorHandler, combined, previous); } while (current != previous); } }
+        public event ConnectEvent NotifyConnect { add { connectHandler += value; } remove { connectHandler -= value; } }
+        public event ConnectEvent NotifyDisconnect { add { disconnectHandler += value; } remove { disconnectHandler -= value; } }
+        public event RecvEvent NotifyRecving { add { recvHandler += value; } remove { recvHandler -= value; } }   // Receiving from device
+        public event ErrorEvent NotifySending { add { sendingHandler += value; } remove { sendingHandler -= value; } }  // Device to send information
+        public event ErrorEvent NotifyError { add { errorHandler += value; } remove { errorHandler -= value; } }     // System error
         public delegate void ConnectEvent(IPAddress a, int p);
         public delegate void RecvEvent(byte[] d, int l);
         public delegate void ErrorEvent(string m, string s);
@@ -519,8 +510,6 @@ namespace Item
                                 {
                                     //相手から送られて来た長さ以下のデータの場合、戻る様にする対応
                                     //受信データをカンマで分割して長さによって指定する領域を読み込む
-                                    string str = System.Text.Encoding.UTF8.GetString(buff, 0, len);
-                                    string[] token = str.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
                                     //長さを指定する領域から指定された長さを読み込む
                                     //GetBinaryLength(byte[] buff, int length) = 終了文字列位置を返す
                                     try
@@ -599,12 +588,10 @@ namespace Item
     {
         private UdpClient udp;
 
-        Udp.RecvEvent recvHandler = (byte[] d, int l) => { };
-        Udp.ErrorEvent errorHandler = (string m, string s) => { };
-        public event RecvEvent Notify { add { notify += value; } remove { notify -= value; } }
-        private event RecvEvent notify { add { var current = this.recvHandler; Udp.RecvEvent previous; do { previous = current; var combined = (Udp.RecvEvent)Delegate.Combine(previous, value); current = Interlocked.CompareExchange(ref this.recvHandler, combined, previous); } while (current != previous); } remove { var current = this.recvHandler; Udp.RecvEvent previous; do { previous = current; var combined = (Udp.RecvEvent)Delegate.Remove(previous, value); current = Interlocked.CompareExchange(ref this.recvHandler, combined, previous); } while (current != previous); } }
-        public event ErrorEvent NotifyError { add { notifyError += value; } remove { notifyError -= value; } }
-        private event ErrorEvent notifyError { add { var current = this.errorHandler; Udp.ErrorEvent previous; do { previous = current; var combined = (Udp.ErrorEvent)Delegate.Combine(previous, value); current = Interlocked.CompareExchange(ref this.errorHandler, combined, previous); } while (current != previous); } remove { var current = this.errorHandler; Udp.ErrorEvent previous; do { previous = current; var combined = (Udp.ErrorEvent)Delegate.Remove(previous, value); current = Interlocked.CompareExchange(ref this.errorHandler, combined, previous); } while (current != previous); } }
+        private event RecvEvent recvHandler = (byte[] d, int l) => { };
+        private event ErrorEvent errorHandler = (string m, string s) => { };
+        public event RecvEvent Notify { add { recvHandler += value; } remove { recvHandler -= value; } }
+        public event ErrorEvent NotifyError { add { errorHandler += value; } remove { errorHandler -= value; } }
         public delegate void RecvEvent(byte[] d, int l);
         public delegate void ErrorEvent(string m, string s);
 
